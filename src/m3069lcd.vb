@@ -9,7 +9,7 @@ Module M3069Lcd
     Public Declare Function ATF_LCDWriteData Lib "M3069Lcd.dll" Alias "ATF_LCDWriteData" (ByVal hDev As Int32, ByVal Data As Byte) As Int32
     Public Declare Function ATF_LCDInit Lib "M3069Lcd.dll" Alias "ATF_LCDInit" (ByVal hDev As Int32) As Int32
 
-    Public Declare Function ATF_LCDPuts Lib "M3069Lcd.dll" Alias "ATF_LCDPuts" (ByVal hDev As Int32, ByRef szData As String) As Int32
+    Public Declare Function ATF_LCDPuts Lib "M3069Lcd.dll" Alias "ATF_LCDPuts" (ByVal hDev As Int32, ByVal szData As String) As Int32
 
     ' Function Select
     Public Const ATF_LCD_CLEAR As Byte = &H1
