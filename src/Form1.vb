@@ -59,10 +59,10 @@ Public Class Form1
         Call ATF_LCDInit(m_hDev)
 
         '//背面LEDを十字キーコントロールにする
-        Call ATF_LCDWriteReg(m_hDev, 1)
+        Call ATF_LCDWriteReg(m_hDev, ATF_LCD_CLEAR)
 
         '//カーソル非表示&ブリンク非表示
-        Call ATF_LCDWriteReg(m_hDev, &HC)
+        Call ATF_LCDWriteReg(m_hDev, ATF_LCD_ENABLE)
 
         '//１秒ごとの繰り返しのタイマーを開始
         Timer1.Enabled = True
@@ -89,7 +89,7 @@ Public Class Form1
         sTimer = Format(Date.Now, "MM/dd HH:mm:ss")
 
         '//2ラインめにカーソルをセット
-        Call ATF_LCDWriteReg(m_hDev, &H2)
+        Call ATF_LCDWriteReg(m_hDev, ATF_LCD_HOME)
 
         '//データの描画
         Call ATF_LCDPuts(m_hDev, sTimer)
@@ -122,7 +122,7 @@ Public Class Form1
         End If
 
         '//カーソルを1ライン目の先頭にセット
-        Call ATF_LCDWriteReg(m_hDev, &HC0)
+        Call ATF_LCDWriteReg(m_hDev, ATF_LCD_SET_DDRAM Or &H40)
 
         '//テキストボックスに入力された半角文字の描画
         Call ATF_LCDPuts(m_hDev, TextBox1.Text)
