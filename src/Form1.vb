@@ -58,7 +58,7 @@ Public Class Form1
         '//初期化
         Call ATF_LCDInit(m_hDev)
 
-        '//背面LEDを十字キーコントロールにする
+        '//表示をクリア
         Call ATF_LCDWriteReg(m_hDev, ATF_LCD_CLEAR)
 
         '//カーソル非表示&ブリンク非表示
@@ -88,7 +88,7 @@ Public Class Form1
         '//日付時刻セットした文字列の生成
         sTimer = Format(Date.Now, "MM/dd HH:mm:ss")
 
-        '//2ラインめにカーソルをセット
+        '//1ラインめにカーソルをセット
         Call ATF_LCDWriteReg(m_hDev, ATF_LCD_HOME)
 
         '//データの描画
@@ -121,7 +121,7 @@ Public Class Form1
             Exit Sub
         End If
 
-        '//カーソルを1ライン目の先頭にセット
+        '//カーソルを2ライン目の先頭にセット
         Call ATF_LCDWriteReg(m_hDev, ATF_LCD_SET_DDRAM Or &H40)
 
         '//テキストボックスに入力された半角文字の描画
